@@ -43,6 +43,7 @@ Public Class Form1
         printarrayline0 = 1
         printcursory0 = 0
         printcursorx0 = 0
+        Form2.Show()
     End Sub
 
     ''' <summary>
@@ -79,7 +80,7 @@ Public Class Form1
 
         ttx("(1) open the folder which you want to tag" + vbCrLf + "(2) sort the files by date" + vbCrLf + "(3) select the newest PDF [which has not been marked, yet]" + vbCrLf + "===> all 'older' PDF's will be tagged now with filename and your comments")
         dp1 = indirfull("c:\", "All PDFs|*.pdf")
-        nofi = dp1.LastIndexOf("\")
+        nofi = dp1.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn1 = dp1.Substring(0, nofi + 1)
         bak = dp1.Substring(nofi + 1)
 
@@ -105,7 +106,7 @@ Public Class Form1
         ' and are reported as bb.
         While txt = "modified" And errnofi = 0
             For Each foundFile As String In My.Computer.FileSystem.GetFiles(rn1)
-                nofi = foundFile.LastIndexOf("\")
+                nofi = foundFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 rn2 = foundFile.Substring(0, nofi + 1)
                 bak = foundFile.Substring(nofi + 1)
                 dend = CType(My.Computer.FileSystem.GetFileInfo(foundFile).LastWriteTime.ToString, Date)
@@ -284,7 +285,7 @@ Public Class Form1
                         ' therefore gets its own script file, and viewer instances still running
                         ' from earlier launches do not read each other's script. Example:
                         ' C:\a\b.pdf gives TestJS.Cabpdf.txt.
-                        trackpdfi = Replace(foundFile, "\", "")
+                        trackpdfi = Replace(foundFile, IO.Path.DirectorySeparatorChar, "")
                         trackpdfi = Replace(trackpdfi, ".", "")
                         trackpdfi = Replace(trackpdfi, ":", "")
                         trackpdf = rn1 & "\TESTDIR\TestJS." & trackpdfi & ".txt"
@@ -372,7 +373,7 @@ Public Class Form1
         ' click in the list can rebuild the full path.
         For Each foundFile In My.Computer.FileSystem.GetFiles(folderName)
             Dim pth = foundFile
-            nofi = pth.LastIndexOf("\")
+            nofi = pth.LastIndexOf(IO.Path.DirectorySeparatorChar)
             folderName = pth.Substring(0, nofi + 1)
             fileName = pth.Substring(nofi + 1)
             If InStr(foundFile, ".pdf") > 1 Then
@@ -403,7 +404,7 @@ Public Class Form1
         outtx3 = ""
         trackpdfi = ""
 
-        nofi = fileName.LastIndexOf("\")
+        nofi = fileName.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn1 = fileName.Substring(0, nofi + 1)
         macdir(rn1 & "\TESTDIR")
         If InStr(fileName, ".pdf") > 0 Then
@@ -543,7 +544,7 @@ Public Class Form1
                 txt1 = Replace(txt1, "§", """")
             End If
 
-            trackpdfi = Replace(fileName, "\", "")
+            trackpdfi = Replace(fileName, IO.Path.DirectorySeparatorChar, "")
             trackpdfi = Replace(trackpdfi, ".", "")
             trackpdfi = Replace(trackpdfi, ":", "")
 
@@ -609,7 +610,7 @@ Public Class Form1
         Dim rn2 As String
 
         dp2 = indirfull("c:\", "All PDFs|*.pdf")
-        nofi = dp2.LastIndexOf("\")
+        nofi = dp2.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn2 = dp2.Substring(0, nofi + 1)
 
         ' The folder line has a fixed y of 10; the rule lines around it continue below the
@@ -619,7 +620,7 @@ Public Class Form1
         printa("================================================================", "Courier New", 14, 1, 1, 10, -1, 700, 1000, 1)
 
         For Each foundFile As String In My.Computer.FileSystem.GetFiles(rn2)
-            nofi = foundFile.LastIndexOf("\")
+            nofi = foundFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
             rn2 = foundFile.Substring(0, nofi + 1)
             bak = foundFile.Substring(nofi + 1)
 
@@ -663,7 +664,7 @@ Public Class Form1
         OpenFileDialog1.FileName = rn1 + rn2
         indat = OpenFileDialog1.ShowDialog.ToString
         path = OpenFileDialog1.FileName
-        nofi = path.LastIndexOf("\")
+        nofi = path.LastIndexOf(IO.Path.DirectorySeparatorChar)
         Return path.Substring(0, nofi + 1)
     End Function
 
@@ -848,6 +849,8 @@ Public Class Form1
     Public Sub dtp_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles dtp.PrintPage
 
         e.HasMorePages = False
+        ' Mono's printer graphics count 72 units per inch, the margins 100: this gives both 1/100 inch.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then e.Graphics.ScaleTransform(0.72, 0.72)
 
         Dim fonaus As FontStyle
         Dim foco As Brush
@@ -1379,7 +1382,7 @@ Public Class Form1
         Dim fico As Integer
 
         dp2 = indirfull("c:\", "All PDFs|*.pdf")
-        nofi = dp2.LastIndexOf("\")
+        nofi = dp2.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn1 = dp2.Substring(0, nofi + 1)
         bak = dp2.Substring(nofi + 1)
 
@@ -1411,7 +1414,7 @@ Public Class Form1
             Dim sop As String 'Dateiname
             Dim dateipfaddoppi As String
 
-            nofi = foundFile.LastIndexOf("\")
+            nofi = foundFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
             rn4 = foundFile.Substring(0, nofi + 1)
             bak = foundFile.Substring(nofi + 1)
 
