@@ -13,6 +13,7 @@ Public Class App
     Implements IDisposable
 
     Public Shared ReadOnly Drive As String = MakeDrive()
+    Private Shared ReadOnly EUtils As Process = StartEUtils()
     Public Form As Form1
     Private ReadOnly runner As Thread
 
@@ -66,12 +67,23 @@ Public Class App
     Private Shared Function MakeDrive() As String
         Dim d = Path.Combine(Path.GetTempPath(), "pmid-tests", "drive_c")
         Dim viewer = "C:/Program Files/Tracker Software/PDF Viewer"
+        If Directory.Exists(d) Then Directory.Delete(d, True)
         Directory.CreateDirectory(Path.Combine(d, "c:", "elvonex"))
         Directory.CreateDirectory(Path.Combine(d, viewer))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PDFXCview.exe"), Path.Combine(d, viewer, "PDFXCview.exe"), True)
         Sh("chmod", "755 """ & Path.Combine(d, viewer, "PDFXCview.exe") & """")
         Sh("ln", "-sfn """ & viewer & "/PDFXCview.exe"" ""C:\Program Files\Tracker Software\PDF Viewer\PDFXCview.exe""", d)
         Return d
+    End Function
+
+    ''' <summary>Starts the E-utilities stand-in and makes it the http proxy, as the start command does.</summary>
+    Private Shared Function StartEUtils() As Process
+        Dim p As New Process()
+        p.StartInfo = New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "EUtils.exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        p.Start()
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & p.StandardOutput.ReadLine())
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() p.Kill()
+        Return p
     End Function
 
     ''' <summary>Runs a command of this machine and returns what it printed.</summary>
