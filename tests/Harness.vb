@@ -121,7 +121,7 @@ Public Module Xdo
     ''' <summary>Waits for a visible window of that name (a dialog's title or a label in it).</summary>
     Public Sub WaitFor(name As String)
         App.Sh("timeout", "30 xdotool search --sync --onlyvisible --name ""^" & name & "$""")
-        Thread.Sleep(1500)
+        Thread.Sleep(3000)
     End Sub
 
     ''' <summary>Types text into the focused box and presses Return.</summary>
