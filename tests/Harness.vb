@@ -118,9 +118,12 @@ End Class
 
 ''' <summary>Answers the program's dialogs through the X server, as a user would.</summary>
 Public Module Xdo
-    ''' <summary>Waits for a visible window of that name (a dialog's title or a label in it).</summary>
+    ''' <summary>
+    ''' Waits for a visible window of that name (a dialog's title or a label in it) and puts the
+    ''' pointer on it: with no window manager, the keys go to the window under the pointer.
+    ''' </summary>
     Public Sub WaitFor(name As String)
-        App.Sh("timeout", "30 xdotool search --sync --onlyvisible --name ""^" & name & "$""")
+        App.Sh("timeout", "30 xdotool search --sync --onlyvisible --name ""^" & name & "$"" mousemove --window %1 5 5")
         Thread.Sleep(3000)
     End Sub
 
