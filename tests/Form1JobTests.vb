@@ -51,7 +51,7 @@ Public Class Form1JobTests
             c.Await()
         End Using
         Assert.Equal({"ERROR22222222.pdf", "From-the-clipboard333333333,.pdf", "Saved-from-XMP-Saved-title11111111.pdf"},
-                     Directory.GetFiles(d).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray())
+                     App.Names(d))
     End Sub
 
     <Fact>

@@ -32,7 +32,7 @@ Public Class Form1RuleTests
         Pdf.Write(Path.Combine(d, "55555555.pdf"), body:="BT /T1_3 1 Tf (Cancer )Tj (Abstract)Tj (in dogs)Tj ET" & vbLf & "BT /F2 1 Tf (To order reprints of this article or to subscribe to the journal, contac\)Tj ET")
         App.ClickAndPick(Function(form) form.Button9, Path.Combine(d, "11111111.pdf"))
         Assert.Equal({"44444444.pdf", "Real-title11111111.pdf", "Tail-name-0123456789.pdf", "Twin44444444.pdf", "in-dogs-Cancer-555555553,.pdf"},
-                     Directory.GetFiles(d).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x, StringComparer.Ordinal).ToArray())
+                     App.Names(d))
     End Sub
 
     <Fact>

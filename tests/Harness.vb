@@ -97,6 +97,11 @@ Public Class App
         Return out
     End Function
 
+    ''' <summary>The names of the files in folder d, in ordinal order.</summary>
+    Public Shared Function Names(d As String) As String()
+        Return Directory.GetFiles(d).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
+    End Function
+
     ''' <summary>A fresh folder for one test's papers.</summary>
     Public Shared Function Folder(name As String) As String
         Dim d = Path.Combine(Path.GetTempPath(), "pmid-tests", name)

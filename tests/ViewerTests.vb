@@ -15,9 +15,14 @@ Public Class ViewerTests
         Return lines
     End Function
 
-    Private Shared Function Script(pdf As String) As String
+    ''' <summary>Where the program writes the viewer's script for pdf.</summary>
+    Private Shared Function ScriptFile(pdf As String) As String
         Dim name = pdf.Replace("/", "").Replace(".", "").Replace(":", "")
-        Return File.ReadAllText(Path.Combine(Path.GetDirectoryName(pdf), "TESTDIR", "TestJS." & name & ".txt"))
+        Return Path.Combine(Path.GetDirectoryName(pdf), "TESTDIR", "TestJS." & name & ".txt")
+    End Function
+
+    Private Shared Function Script(pdf As String) As String
+        Return File.ReadAllText(ScriptFile(pdf))
     End Function
 
     <Fact>
@@ -38,7 +43,7 @@ Public Class ViewerTests
         Dim log = Calls(d, 3)
         Assert.Equal(3, log.Length)
         Assert.All(log, Sub(l) Assert.Contains(vbTab & "save" & vbTab, l))
-        Assert.False(File.Exists(Path.Combine(d, "TESTDIR", "TestJS." & newer.Replace("/", "").Replace(".", "") & ".txt")))
+        Assert.False(File.Exists(ScriptFile(newer)))
 
         Dim s = Script(picked)
         Assert.Contains("contents: ""*AB12*""", s)
