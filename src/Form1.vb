@@ -80,6 +80,7 @@ Public Class Form1
 
         ttx("(1) open the folder which you want to tag" + vbCrLf + "(2) sort the files by date" + vbCrLf + "(3) select the newest PDF [which has not been marked, yet]" + vbCrLf + "===> all 'older' PDF's will be tagged now with filename and your comments")
         dp1 = indirfull("c:\", "All PDFs|*.pdf")
+        If dp1 = "" Then Exit Sub
         nofi = dp1.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn1 = dp1.Substring(0, nofi + 1)
         bak = dp1.Substring(nofi + 1)
@@ -157,7 +158,7 @@ Public Class Form1
                             txt1 = txt1 & "alignment: 1, "
                             txt1 = txt1 & "strokeColor: color.black,"
                             txt1 = txt1 & "fillColor: color.white, "
-                            txt1 = txt1 & "contents: §*" & bak & "*§});"
+                            txt1 = txt1 & "contents: §*" & Replace(bak, "§", "\u00A7") & "*§});"
                             txt1 = txt1 & "};"
 
                             txt1 = txt1 & "for (var p = 0; p < 1; p++) "
@@ -172,7 +173,7 @@ Public Class Form1
                             txt1 = txt1 & "alignment: 1, "
                             txt1 = txt1 & "strokeColor: color.black,"
                             txt1 = txt1 & "fillColor: color.white, "
-                            txt1 = txt1 & "contents: §*" & bak & "*§});"
+                            txt1 = txt1 & "contents: §*" & Replace(bak, "§", "\u00A7") & "*§});"
                             txt1 = txt1 & "};"
 
                         End If
@@ -191,7 +192,7 @@ Public Class Form1
                         txt1 = txt1 & "fillColor: color.transparent, "
                         ' Forward slashes are used because a backslash inside the JavaScript
                         ' string would be read as an escape.
-                        txt1 = txt1 & "contents: §" & Replace(outtx1, "\", "/") & "§});"
+                        txt1 = txt1 & "contents: §" & Replace(Replace(outtx1, "\", "/"), "§", "\u00A7") & "§});"
                         txt1 = txt1 & "};"
 
                         txt1 = txt1 & "for (var p = 0; p < 1; p++) "
@@ -219,7 +220,7 @@ Public Class Form1
                         txt1 = txt1 & "textFont : font.Helv, "
                         txt1 = txt1 & "strokeColor: color.black,"
                         txt1 = txt1 & "fillColor: color.transparent, "
-                        txt1 = txt1 & "contents: §" & Replace(outtx1, "\", "/") & "§});"
+                        txt1 = txt1 & "contents: §" & Replace(Replace(outtx1, "\", "/"), "§", "\u00A7") & "§});"
                         txt1 = txt1 & "};"
 
                         ' Names ending in 3,.pdf get a different script. The note and both
@@ -252,7 +253,7 @@ Public Class Form1
                             txt1 = txt1 & "textFont : font.Helv, "
                             txt1 = txt1 & "strokeColor: color.black,"
                             txt1 = txt1 & "fillColor: color.transparent, "
-                            txt1 = txt1 & "contents: §" & Replace(outtx1, "\", "/") & "§});"
+                            txt1 = txt1 & "contents: §" & Replace(Replace(outtx1, "\", "/"), "§", "\u00A7") & "§});"
                             txt1 = txt1 & "};"
 
                             txt1 = txt1 & "for (var p = 0; p < 1; p++) "
@@ -266,7 +267,7 @@ Public Class Form1
                             txt1 = txt1 & "textFont : font.Helv, "
                             txt1 = txt1 & "strokeColor: color.black,"
                             txt1 = txt1 & "fillColor: color.yellow, "
-                            txt1 = txt1 & "contents: §" & Replace(outtx1, "\", "/") & "§});"
+                            txt1 = txt1 & "contents: §" & Replace(Replace(outtx1, "\", "/"), "§", "\u00A7") & "§});"
                             txt1 = txt1 & "};"
 
                         End If
@@ -289,12 +290,11 @@ Public Class Form1
                         trackpdfi = Replace(trackpdfi, ".", "")
                         trackpdfi = Replace(trackpdfi, ":", "")
                         trackpdf = rn1 & "\TESTDIR\TestJS." & trackpdfi & ".txt"
-                        prfilestr(trackpdf, txt1)
+                        If prfilestr(trackpdf, txt1) <> "" Then Continue For
                         ' Waits for the clock second to change, at most one second, before the
                         ' viewer is started on the script just written.
                         timmer(1)
-                        objshell = "C:\Program Files\Tracker Software\PDF Viewer\PDFXCview.exe /runjs §" & trackpdf & "§ §" & foundFile & "§"
-                        objshell = Replace(objshell, "§", """")
+                        objshell = "C:\Program Files\Tracker Software\PDF Viewer\PDFXCview.exe /runjs """ & trackpdf & """ """ & foundFile & """"
                         ' Shell returns without waiting for the viewer; style 2 starts it
                         ' minimized with focus. Files are handed over faster than they are saved,
                         ' hence the long pause after each pass.
@@ -339,6 +339,7 @@ Public Class Form1
         bb = 0
         Dim dp1 As String
         dp1 = indirpathname("c:\", "All PDFs|*.pdf")
+        If dp1 = "" Then Exit Sub
 
         For Each foundFile As String In My.Computer.FileSystem.GetFiles(dp1)
             bb = bb + 1
@@ -367,6 +368,7 @@ Public Class Form1
 
         ttx("Click a random file to select the appropriate Directory.")
         folderName = indirpathname("c:\", "All PDFs|*.pdf")
+        If folderName = "" Then Exit Sub
         txt3 = folderName
 
         ' Lists only the file names. The folder, with its trailing backslash, stays in txt3 so a
@@ -549,11 +551,10 @@ Public Class Form1
             trackpdfi = Replace(trackpdfi, ":", "")
 
             trackpdf = rn1 & "\TESTDIR\TestJS." & trackpdfi & ".txt"
-            prfilestr(trackpdf, txt1)
+            If prfilestr(trackpdf, txt1) <> "" Then Exit Function
 
             objshell = "C:\Program Files\Tracker Software\PDF Viewer\PDFXCview.exe"
-            outtx3 = "/runjs §" & trackpdf & "§ §" & fileName & "§"
-            outtx3 = Replace(outtx3, "§", """")
+            outtx3 = "/runjs """ & trackpdf & """ """ & fileName & """"
             StartConsolenAnwendung(objshell, outtx3)
 
         End If
@@ -580,6 +581,7 @@ Public Class Form1
 
         AddHandler p.OutputDataReceived, AddressOf WriteProcessOutput
         p.Start()
+        p.BeginOutputReadLine()
 
     End Sub
     Private Shared numOutputLines As Integer = 0
@@ -610,6 +612,7 @@ Public Class Form1
         Dim rn2 As String
 
         dp2 = indirfull("c:\", "All PDFs|*.pdf")
+        If dp2 = "" Then Exit Sub
         nofi = dp2.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn2 = dp2.Substring(0, nofi + 1)
 
@@ -647,7 +650,7 @@ Public Class Form1
     ''' <summary>
     ''' Lets the user pick a file and returns only its folder, ending in a backslash. The part of
     ''' path after the last backslash is appended to the filter and preset as the file name; with
-    ''' "c:\" that part is empty.
+    ''' "c:\" that part is empty. A cancelled dialog returns an empty string.
     ''' </summary>
     Function indirpathname(path As String, ifil2 As String)
         Dim nofi As Integer
@@ -663,13 +666,15 @@ Public Class Form1
         OpenFileDialog1.Filter = ifil2
         OpenFileDialog1.FileName = rn1 + rn2
         indat = OpenFileDialog1.ShowDialog.ToString
+        If indat <> "OK" Then Return ""
         path = OpenFileDialog1.FileName
         nofi = path.LastIndexOf(IO.Path.DirectorySeparatorChar)
         Return path.Substring(0, nofi + 1)
     End Function
 
     ''' <summary>
-    ''' Same dialog as indirpathname, but returns the full path of the chosen file.
+    ''' Same dialog as indirpathname, but returns the full path of the chosen file, or an empty
+    ''' string when cancelled.
     ''' </summary>
     Function indirfull(path As String, ifil2 As String)
         Dim nofi As Integer
@@ -685,6 +690,7 @@ Public Class Form1
         OpenFileDialog1.Filter = ifil2
         OpenFileDialog1.FileName = rn1 + rn2
         indat = OpenFileDialog1.ShowDialog.ToString
+        If indat <> "OK" Then Return ""
         Return OpenFileDialog1.FileName
     End Function
 
@@ -702,6 +708,7 @@ Public Class Form1
         OpenFileDialog1.Filter = ifil2
         OpenFileDialog1.FileName = rn1 + rn2
         indat = OpenFileDialog1.ShowDialog.ToString
+        If indat <> "OK" Then Return ""
         Return OpenFileDialog1.FileName
     End Function
 
@@ -992,7 +999,7 @@ Public Class Form1
                 If preliz > platub Then
                     preliz = 0
                     e.HasMorePages = True
-                    printarrayline0 = prarlif
+                    printarrayline0 = prarlif + 1
                     Exit Sub
                 End If
                 e.HasMorePages = False
@@ -1008,8 +1015,8 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Creates or overwrites the file with prdata. On failure it breaks into the debugger and
-    ''' carries on; the caller is not told.
+    ''' Creates or overwrites the file with prdata. On failure it shows the error and returns it;
+    ''' on success it returns an empty string.
     ''' </summary>
     Function prfilestr(path As String, prdata As String) As String
         Try
@@ -1019,8 +1026,8 @@ Public Class Form1
             End Using
 
         Catch ex As Exception
-            Debugger.Break()
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Return ex.Message
         End Try
         prfilestr = ""
     End Function
@@ -1123,7 +1130,7 @@ Public Class Form1
                 Next
             Next
             Clipboard.SetData(DataFormats.Text, txt & vbLf & vbCr & "|}")
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             bb = bb + 1
         Loop Until bb >= 1
     End Sub
@@ -1180,8 +1187,8 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Returns the edited text when Form3 closes with OK. Otherwise the function ends without
-    ''' Return and yields Nothing.
+    ''' Returns the edited text when Form3 closes with OK. Otherwise it returns an empty string, and
+    ''' the new name is the old name's tail alone.
     ''' </summary>
     Function ibubox(text1 As String)
         Form3.TextBox1.Text = text1
@@ -1189,6 +1196,7 @@ Public Class Form1
             Return Form3.TextBox1.Text
         Else
             ' Form cancelled
+            Return ""
         End If
 
     End Function
@@ -1382,6 +1390,7 @@ Public Class Form1
         Dim fico As Integer
 
         dp2 = indirfull("c:\", "All PDFs|*.pdf")
+        If dp2 = "" Then Exit Function
         nofi = dp2.LastIndexOf(IO.Path.DirectorySeparatorChar)
         rn1 = dp2.Substring(0, nofi + 1)
         bak = dp2.Substring(nofi + 1)
@@ -1672,14 +1681,13 @@ Public Class Form1
 
                     Try
                         ' RenameFile takes a bare name, not a path. purge has removed \ and :, so
-                        ' the file stays in its folder. The loop retries until the rename
-                        ' succeeds; an IOException, such as from a viewer still holding the file,
-                        ' only shows the message before the next try.
+                        ' the file stays in its folder. An IOException, such as from a viewer
+                        ' still holding the file, shows the message and the file keeps its name.
                         My.Computer.FileSystem.RenameFile(foundFile.Substring(0), shortpre & bak)
                         errnofi2 = -1
                     Catch ex As IOException
                         MsgBox("Close the PDF Viewer, then paste the new filename into the box. THIS FILE CANNOT BE REAMED. The next box shows the next file.", MsgBoxStyle.Exclamation)
-                        errnofi2 = 0
+                        errnofi2 = -1
                     End Try
                 End While
             End If

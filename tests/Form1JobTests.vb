@@ -21,6 +21,7 @@ Public Class Form1JobTests
         Pdf.Write(Path.Combine(d, "11111111.pdf"), "Saved title", "Saved from XMP")
         Pdf.Write(Path.Combine(d, "22222222.pdf"), "Broken title")
         Pdf.Write(Path.Combine(d, "33333333.pdf"), "Copied title")
+        Pdf.Write(Path.Combine(d, "44444444.pdf"), "Closed title")
         Using app As New App()
             app.Ui(Function()
                        Clipboard.SetText("From the clipboard")
@@ -29,7 +30,7 @@ Public Class Form1JobTests
             Dim c = app.Click(Function() app.Form.Button8)
             Xdo.Open(Path.Combine(d, "11111111.pdf"))
             Dim proposal = ""
-            For i = 1 To 3
+            For i = 1 To 4
                 Dim last = proposal
                 While Not proposal.Contains("title") OrElse proposal = last
                     Threading.Thread.Sleep(300)
@@ -44,13 +45,14 @@ Public Class Form1JobTests
                                f3.Button3.PerformClick()
                                f3.Button4.PerformClick()
                            End If
-                           f3.Button1.PerformClick()
+                           ' Closing Form3, which gives Cancel, leaves the paper as it is.
+                           If proposal.Contains("Closed") Then f3.DialogResult = DialogResult.Cancel Else f3.Button1.PerformClick()
                            Return 0
                        End Function)
             Next
             c.Await()
         End Using
-        Assert.Equal({"ERROR22222222.pdf", "From-the-clipboard333333333,.pdf", "Saved-from-XMP-Saved-title11111111.pdf"},
+        Assert.Equal({"44444444.pdf", "ERROR22222222.pdf", "From-the-clipboard333333333,.pdf", "Saved-from-XMP-Saved-title11111111.pdf"},
                      App.Names(d))
     End Sub
 
@@ -106,6 +108,19 @@ Public Class Form1JobTests
             Assert.Contains("|<b>&#xF0FFF;</b> ||&#x<span></span>F0FFF;", table)
             Assert.EndsWith("|}", table)
             Assert.Equal(4097, table.Split({"|-"}, StringSplitOptions.None).Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledPickLeavesThePapersAlone()
+        Using app As New App()
+            For Each button In {app.Form.Button1, app.Form.Button2, app.Form.Button3, app.Form.Button4, app.Form.Button8, app.Form.Button9}
+                Dim c = app.Click(Function() button)
+                Xdo.WaitFor("Open")
+                App.Sh("xdotool", "key Escape")
+                c.Await(20)
+            Next
+            Assert.Equal(0, app.Ui(Function() app.Form.ListBox1.Items.Count))
         End Using
     End Sub
 
