@@ -52,21 +52,22 @@ Public Class Form4
                 R = System.Net.WebRequest.Create(request)
                 R.Timeout = -1
                 Dim lbank As Integer = weburl.Length
-                Dim respon As System.Net.HttpWebResponse
-                respon = R.GetResponse()
-                Dim stream As System.IO.Stream
-                stream = respon.GetResponseStream()
-                Dim sr As System.IO.StreamReader
-                sr = New System.IO.StreamReader(stream)
-                Dim strng As String = sr.ReadToEnd
-                sr.Close()
-                stream.Close()
-                respon.Close()
-                Return strng
+                Using respon As System.Net.HttpWebResponse = R.GetResponse()
+                    Dim stream As System.IO.Stream
+                    stream = respon.GetResponseStream()
+                    Dim sr As System.IO.StreamReader
+                    sr = New System.IO.StreamReader(stream)
+                    Dim strng As String = sr.ReadToEnd
+                    sr.Close()
+                    stream.Close()
+                    respon.Close()
+                    Return strng
+                End Using
             Catch ex As Exception
-                retrycount = "t"
+                If MsgBox(ex.Message, MsgBoxStyle.RetryCancel, "E-utilities") = MsgBoxResult.Retry Then retrycount = "t"
             End Try
         Loop
+        Return ""
     End Function
 
     Private Function esearchcnt(esearchask1 As String)
@@ -76,6 +77,7 @@ Public Class Form4
         retststr = webstr(esearchask1)
         I1 = retststr.IndexOf("<Count>")
         I2 = retststr.IndexOf("</Count>")
+        If I1 < 0 Or I2 < 0 Then Return "0"
         Return retststr.Substring(I1 + 7, I2 - I1 - 7)
 
     End Function
@@ -122,6 +124,7 @@ Public Class Form4
         Dim esearch As String = ""
         Dim ni As Integer = 0
         Dim esergebnis As Object = "retry"
+        sterm = Uri.EscapeDataString(sterm)
 
         If smode = "whopub" Or smode = "yrti" Or smode = "ti" Then
 
@@ -133,7 +136,7 @@ Public Class Form4
         If maxminz = 0 Then TextBox2.Text = "Your Search Retrieved ZERO records"
         If maxminz > 9999 Then TextBox2.Text = "This is not a PubMed dumper. You can check 9999 records." & vbCrLf & maxminz
 
-        If maxminz > 0 And maxminz < 10001 Then
+        If maxminz > 0 And maxminz < 10000 Then
 
             If db = "PubMed" Then ni = MessageBox.Show("PubMed has " & maxminz & " Papers, this means " & 1 + Int(maxminz / 200) & " min of processing time.", "Collect PubMed Items", MessageBoxButtons.YesNo)
             If db = "PMC" Then ni = MessageBox.Show("PMC has " & maxminz & " Papers, this means " & 1 + Int(maxminz / 200) & " min of processing time.", "Collect P-M-C Items", MessageBoxButtons.YesNo)
@@ -165,7 +168,7 @@ Public Class Form4
                     If i02 = 100 Or i01 = i03 Then
                         i022 = i022.Substring(0, i022.Length)
 
-                        esergebnis = esergebnis + efetchstr(i022, "1", "100", db)
+                        esergebnis = esergebnis + efetchstr(i022, "0", "100", db)
                         i022 = ""
                         i02 = 0
                     End If
@@ -185,8 +188,8 @@ Public Class Form4
 
         Dim strng As String = ""
 
-        If db = "PubMed" Then strng = webstr("http://eutils.ncbi.nih.gov/entrez/eutils/efetch.fcgi?&db=pubmed&tool=YOUR_TOOL_NAME&email=user@mail.example&id=" + efs + "&retstart" + efmin + "&retmax" + efmax + "retmode=text&rettype=medline")
-        If db = "PMC" Then strng = webstr("http://eutils.ncbi.nih.gov/entrez/eutils/efetch.fcgi?&db=pmc&tool=YOUR_TOOL_NAME&email=user@mail.example&id=" + efs + "&retstart" + efmin + "&retmax" + efmax + "retmode=text&rettype=medline")
+        If db = "PubMed" Then strng = webstr("http://eutils.ncbi.nih.gov/entrez/eutils/efetch.fcgi?&db=pubmed&tool=YOUR_TOOL_NAME&email=user@mail.example&id=" + efs + "&retstart=" + efmin + "&retmax=" + efmax + "&retmode=text&rettype=medline")
+        If db = "PMC" Then strng = webstr("http://eutils.ncbi.nih.gov/entrez/eutils/efetch.fcgi?&db=pmc&tool=YOUR_TOOL_NAME&email=user@mail.example&id=" + efs + "&retstart=" + efmin + "&retmax=" + efmax + "&retmode=text&rettype=medline")
 
         Return strng
     End Function
@@ -308,7 +311,7 @@ Public Class Form4
         cs = cs.Replace("Cuba", "<b>Cuba</b>")
         cs = cs.Replace("Utah", "<i><b>UT</b></i>")
         cs = cs.Replace("UT", "<i><b>UT</b></i>")
-        cs = cs.Replace("North Caroline", "<i><NC></b></i>")
+        cs = cs.Replace("North Caroline", "<i><b>NC</b></i>")
         cs = cs.Replace("NC", "<i><b>NC</b></i>")
         cs = cs.Replace("Texas", "<i><b>Texas</b></i>")
         cs = cs.Replace("TX", "<i><b>TX</b></i>")
@@ -710,6 +713,7 @@ Public Class Form4
                 indexerst1 = estz.IndexOf("PMC -")
                 indexerst2 = estz.IndexOf("PMC -", indexerst1 + 1)
             End If
+            If indexerst2 < 0 Then Exit Do
             estab = estz.Substring(indexerst1, indexerst2 - indexerst1)
             pubreportpcnt = 1
             Do While pubreportpcnt = 1
@@ -723,7 +727,7 @@ Public Class Form4
                 abarset(estab, "AD  - ", 4, abarn)
                 abarset(estab, "TA  - ", 5, abarn)
                 abarset(estab, "DP  - ", 6, abarn)
-                abarset(estab, "DP  - ", 18, abarn)
+                abarset(estab, "DP  - ", 20, abarn)
                 abarset(estab, "VI  - ", 7, abarn)
                 abarset(estab, "IP  - ", 8, abarn)
                 abarset(estab, "PG  - ", 9, abarn)
@@ -773,7 +777,7 @@ Public Class Form4
     End Sub
 
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
-        showlink(Replace("http://www.medlist.example/sitesearch.php?S1=" & TextBox1.Text & "&S2=" & TextBox4.Text & "&S3=" & TextBox5.Text, " ", "+"))
+        showlink(Replace("http://www.medlist.example/sitesearch.php?S1=" & Uri.EscapeDataString(TextBox1.Text) & "&S2=" & Uri.EscapeDataString(TextBox4.Text) & "&S3=" & Uri.EscapeDataString(TextBox5.Text), " ", "+"))
     End Sub
 
     Private Sub Button9_Click(sender As Object, e As EventArgs)

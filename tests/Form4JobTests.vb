@@ -84,6 +84,25 @@ Public Class Form4JobTests
     End Sub
 
     <Fact>
+    Public Sub AsksToRetryWhenTheServiceCannotBeReached()
+        Dim proxy = Net.WebRequest.DefaultWebProxy
+        Using app = OpenElvoNex("IL35")
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:1")
+            Try
+                Dim c = app.Click(Function() MyProject.Forms.Form4.Button1)
+                Xdo.WaitFor("E-utilities")
+                Xdo.Type("")
+                Xdo.WaitFor("E-utilities")
+                App.Sh("xdotool", "key Escape")
+                c.Await()
+            Finally
+                Net.WebRequest.DefaultWebProxy = proxy
+            End Try
+            Assert.StartsWith("Your Search Retrieved ZERO records", app.Ui(Function() MyProject.Forms.Form4.TextBox2.Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClearRecordsLeavesOnlyTheNextSearch()
         Using app = OpenElvoNex("fibrosis")
             Search(app, Function(f) f.Button1, "Collect PubMed Items")

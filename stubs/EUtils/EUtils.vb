@@ -38,7 +38,7 @@ Module EUtils
 
     ''' <summary>
     ''' The answer to a request for an absolute URL (as a proxy is asked) or a path. Parameters
-    ''' without "=" (the caller's "&amp;retstart1") are passed over.
+    ''' without "=" are passed over.
     ''' </summary>
     Function Answer(ByVal target As String) As String
         Dim url = New Uri(If(target.StartsWith("/"), "http://127.0.0.1" & target, target))
