@@ -54,15 +54,12 @@ Public Class Form1
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim dstart As Date
         Dim dend As Date
-        Dim dp2 As String
         Dim nofi As Integer
         Dim outtx1 As String
         Dim trackpdf As String
         Dim objshell As String
-        Dim outtx3 As String
         Dim trackpdfi As String
         Dim dp1, rn1, rn2 As String
-        Dim txt2 As String
         Dim txt1 As String
         Dim txt As String
         Dim aa As Integer
@@ -70,10 +67,8 @@ Public Class Form1
         Dim errnofi As Integer
         Dim bak As String
 
-        outtx3 = ""
         trackpdf = ""
         trackpdfi = ""
-        txt2 = ""
         rn2 = ""
         txt1 = ""
         txt = "modified"
@@ -96,8 +91,6 @@ Public Class Form1
         txt4 = InputBox("Note wich appears on all documents page 2")
         txt4 = txt4.Replace("\", "\\").Replace("""", "\""").Replace("§", "\u00A7")
         macdir(rn1 & "\TESTDIR")
-
-        dp2 = ""
 
         ' Each pass stamps every PDF whose last-write time is not later than the selected file's.
         ' The viewer saves each stamped file, which moves its write time past dstart, so later
@@ -271,8 +264,6 @@ Public Class Form1
                             txt1 = txt1 & "};"
 
                         End If
-                        outtx3 = Replace(rn2, "\", "/")
-                        outtx3 = Replace(outtx3, ":", "")
 
                         ' Saving through the viewer is what moves the file's write time past
                         ' dstart and ends its processing.
@@ -359,8 +350,6 @@ Public Class Form1
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        Dim i As Integer
-        i = 1
         Dim foundFile As String
         Dim folderName As String
         Dim fileName As String
@@ -374,10 +363,9 @@ Public Class Form1
         ' Lists only the file names. The folder, with its trailing backslash, stays in txt3 so a
         ' click in the list can rebuild the full path.
         For Each foundFile In My.Computer.FileSystem.GetFiles(folderName)
-            Dim pth = foundFile
-            nofi = pth.LastIndexOf(IO.Path.DirectorySeparatorChar)
-            folderName = pth.Substring(0, nofi + 1)
-            fileName = pth.Substring(nofi + 1)
+            nofi = foundFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
+            folderName = foundFile.Substring(0, nofi + 1)
+            fileName = foundFile.Substring(nofi + 1)
             If InStr(foundFile, ".pdf") > 1 Then
                 ListBox1.Items.Add(fileName)
             End If
@@ -389,10 +377,8 @@ Public Class Form1
     ''' the docprintmode field. If that field is not 01 to 04, the script written is empty.
     ''' </summary>
     Function pdfprint(fileName As String, pdftyp As String)
-        Dim ijo = ""
         Dim rn1 As String
         Dim nofi As String
-        Dim outtx1 As String
         Dim objshell As String
         Dim outtx3 As String
         Dim trackpdf As String
@@ -400,7 +386,6 @@ Public Class Form1
         Dim txt1 As String
 
         txt1 = ""
-        outtx1 = ""
         rn1 = ""
         objshell = ""
         outtx3 = ""
@@ -637,11 +622,9 @@ Public Class Form1
     ''' string otherwise. The folder is created only when nothing of that name is there.
     ''' </summary>
     Function macdir(dirname As String)
-        Dim DirPath As String
         Dim strNamen As String
 
-        DirPath = dirname
-        strNamen = Dir(DirPath, vbDirectory)
+        strNamen = Dir(dirname, vbDirectory)
         If Len(strNamen) < 1 Then
             MkDir(dirname)
         End If
@@ -740,7 +723,7 @@ Public Class Form1
 
         Try
             Using reader As StreamReader = New StreamReader(path)
-                infilestr = reader.ReadToEnd.ToString
+                infilestr = reader.ReadToEnd
                 reader.Close()
             End Using
         Catch
@@ -756,7 +739,6 @@ Public Class Form1
         Dim nofi As Integer
         Dim rn1 As String
         Dim rn2 As String
-        Dim prfilebmp1 As String
         Dim ifil2 As String
 
 
@@ -768,7 +750,7 @@ Public Class Form1
         SaveFileDialog1.InitialDirectory = rn1
         SaveFileDialog1.Filter = ifil2
 
-        If ipb = 0 Then prfilebmp1 = SaveFileDialog1.ShowDialog.ToString
+        If ipb = 0 Then SaveFileDialog1.ShowDialog()
 
         If ipb = 1 Then SaveFileDialog1.FileName = rn1 + rn2
 
@@ -820,7 +802,7 @@ Public Class Form1
             ' A line feed at position 0 is not treated as a split point.
             If nofi > 0 Then
                 patext2 = patext.Substring(nofi + 1)
-                patext = patext.Substring(0, nofi - 0)
+                patext = patext.Substring(0, nofi)
             Else
                 wiposi = False
             End If
@@ -861,7 +843,6 @@ Public Class Form1
 
         Dim fonaus As FontStyle
         Dim foco As Brush
-        Dim foco0 As Brush
         Dim foto0 As Font
 
         Dim prarli As Integer
@@ -876,7 +857,6 @@ Public Class Form1
 
         Dim folix As Integer
         Dim lBrushWidth As Integer
-        Dim folik As Integer
         Dim spchar0 As Integer
         Dim spchar1 As Integer
         Dim spchar2 As Integer
@@ -1037,12 +1017,9 @@ Public Class Form1
     ''' seconds. It spins on the UI thread, so the form neither repaints nor responds meanwhile.
     ''' </summary>
     Function timmer(timm As Integer)
-        Dim sekd As Integer
         Dim seko As Integer
 
-        Dim se As Integer = 1
-        sekd = timm
-        For timmi = 1 To sekd
+        For timmi = 1 To timm
             seko = Now.Second
             If seko = 60 Then
             Else
@@ -1208,8 +1185,6 @@ Public Class Form1
     ''' the dotless ...eps patterns.
     ''' </summary>
     Function nixis(gurk, anamodus)
-        Dim doumod As String
-
         nixis = 0
 
         If anamodus = 0 Or anamodus = 1 Then
@@ -1355,33 +1330,13 @@ Public Class Form1
         Dim dp2 As String
 
         Dim rn1 As String
-        Dim rn2 As String
-        Dim rn3 As String
-
-        Dim dstart As Date
-        Dim dend As Date
-
-        Dim doupfi As String
-
-        Dim doutitel As String
         Dim doutitel2 As String
-        Dim alte As String
-        Dim neu As String
-        Dim alte1 As Integer
-        Dim neu1 As Integer
-        Dim errnofi As Integer
-        Dim modnofi As Integer
-
         Dim aa As Integer
-        Dim bb As Integer
-
-        Dim errnofi1 As Integer
         Dim errnofi2 As Integer
 
         Dim bak As String
         Dim rn4 As String
         Dim shortpre As String
-        Dim ext3 As String
         Dim ext2 As String
 
         Dim a3 As Integer
@@ -1395,33 +1350,21 @@ Public Class Form1
         rn1 = dp2.Substring(0, nofi + 1)
         bak = dp2.Substring(nofi + 1)
 
-        modnofi = 0
         aa = 0
-        bb = -1
-        errnofi = 0
-        dstart = CType(My.Computer.FileSystem.GetFileInfo(dp2).LastWriteTime.ToString, Date)
         fico = 0
         macdir(rn1 & "\renamed")
 
         ext2 = ""
         rn4 = ""
         bak = ""
-        ext3 = ""
         doutitel2 = ""
-        neu1 = 0
-        doupfi = ""
-        alte1 = 0
         a3 = 0
         a4 = 0
         a5 = 0
         shortpre = ""
-        neu = ""
         ' GetFiles returns the whole list up front, so files renamed during the loop are not
         ' visited again under their new names.
         For Each foundFile As String In My.Computer.FileSystem.GetFiles(rn1)
-
-            Dim sop As String 'Dateiname
-            Dim dateipfaddoppi As String
 
             nofi = foundFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
             rn4 = foundFile.Substring(0, nofi + 1)
@@ -1429,11 +1372,10 @@ Public Class Form1
 
             ' The whole file is read as text, so titles are found only where they are stored
             ' uncompressed.
-            ext2 = My.Computer.FileSystem.ReadAllText(foundFile.Substring(0))
+            ext2 = My.Computer.FileSystem.ReadAllText(foundFile)
 
             shortpre = ""
             doutitel2 = ""
-            ext3 = ""
 
             a3 = 0
             a4 = 0
@@ -1477,7 +1419,6 @@ Public Class Form1
                     a4 = -1
                 End While
                 a4 = 0
-                ext3 = doutitel2
                 a3 = 0
             End If
             a3 = 0
@@ -1511,7 +1452,6 @@ Public Class Form1
                     a4 = -1
                 End While
                 a4 = 0
-                ext3 = doutitel2
                 a3 = 0
             End If
 
@@ -1523,8 +1463,6 @@ Public Class Form1
                 a4 = 0
                 a3 = 0
                 While a4 > -1
-                    alte1 = 0
-
                     a3 = InStr(a3 + 1, ext2, "<<")
                     If a3 > 1 Then
                         a4 = a3
@@ -1552,7 +1490,6 @@ Public Class Form1
                     End If
                 End While
                 a4 = 0
-                ext3 = doutitel2
                 a3 = 0
                 While a4 > -1
                     a3 = InStr(a3 + 1, ext2, "<dc:title>")
@@ -1581,7 +1518,6 @@ Public Class Form1
                 End While
             ElseIf anamodus = 1 Then
                 a4 = 0
-                ext3 = doutitel2
                 a3 = 0
                 While a4 > -1
                     a3 = InStr(a3 + 1, ext2, "<dc:title>")
@@ -1609,11 +1545,8 @@ Public Class Form1
                     End If
                 End While
                 a4 = 0
-                ext3 = doutitel2
                 a3 = 0
                 While a4 > -1
-                    alte1 = 0
-
                     a3 = InStr(a3 + 1, ext2, "<<")
                     If a3 > 1 Then
                         a4 = a3
@@ -1683,7 +1616,7 @@ Public Class Form1
                         ' RenameFile takes a bare name, not a path. purge has removed \ and :, so
                         ' the file stays in its folder. An IOException, such as from a viewer
                         ' still holding the file, shows the message and the file keeps its name.
-                        My.Computer.FileSystem.RenameFile(foundFile.Substring(0), shortpre & bak)
+                        My.Computer.FileSystem.RenameFile(foundFile, shortpre & bak)
                         errnofi2 = -1
                     Catch ex As IOException
                         MsgBox("Close the PDF Viewer, then paste the new filename into the box. THIS FILE CANNOT BE REAMED. The next box shows the next file.", MsgBoxStyle.Exclamation)
@@ -1693,7 +1626,7 @@ Public Class Form1
             End If
 
             fico = fico + 1
-            TextBox1.Text = fico & " - " & foundFile.Substring(0) & " ---> " & shortpre & bak
+            TextBox1.Text = fico & " - " & foundFile & " ---> " & shortpre & bak
             TextBox1.Refresh()
             Form3.nofi = 0
         Next

@@ -51,7 +51,6 @@ Public Class Form4
                 Dim R As System.Net.WebRequest
                 R = System.Net.WebRequest.Create(request)
                 R.Timeout = -1
-                Dim lbank As Integer = weburl.Length
                 Using respon As System.Net.HttpWebResponse = R.GetResponse()
                     Dim stream As System.IO.Stream
                     stream = respon.GetResponseStream()
@@ -120,7 +119,6 @@ Public Class Form4
     Public Function esearchkomplexstr(sterm As String, smode As String, db As String)
         Dim zusatztrennzeichen As String = ","
         Dim maxminz As Integer = 0
-        Dim ccn As Integer = 0
         Dim esearch As String = ""
         Dim ni As Integer = 0
         Dim esergebnis As Object = "retry"
@@ -153,7 +151,6 @@ Public Class Form4
                 If db = "PMC" Then esearch = esearchstr("http://eutils.ncbi.nlm.nih.gov/entrez/eutils/esearch.fcgi?db=pmc&tool=YOUR_TOOL_NAME&email=user@mail.example&term=" & sterm & "&retmode=xml&rettype=uilist&sort=journal&retstart=0&retmax=" & maxminz)
                 esearch = esearch & ","
                 Dim i01 As Integer = 0
-                Dim i021 As Integer = 1
                 Dim i02 As Integer = 0
                 Dim i03 As Integer = 0
                 Dim i022 As String = ""
@@ -166,8 +163,6 @@ Public Class Form4
                     i01 = i01 + 1
                     If i023 = zusatztrennzeichen Then i02 = i02 + 1
                     If i02 = 100 Or i01 = i03 Then
-                        i022 = i022.Substring(0, i022.Length)
-
                         esergebnis = esergebnis + efetchstr(i022, "0", "100", db)
                         i022 = ""
                         i02 = 0
@@ -426,10 +421,8 @@ Public Class Form4
     End Function
 
     Public Function whopub(ByVal whopper As String, ByVal db As String)
-        Dim whopubstart As Date = Date.Now
         Dim bl As String = " target=" + ChrW(34) + "_blank" + ChrW(34)
         Dim gesant As String = ""
-        Dim gesant1 As String = ""
 
         Dim sterm As Integer = 1
         Dim tterm As Integer = 1
@@ -491,8 +484,6 @@ Public Class Form4
                             If db = "PubMed" Then ListBox1.Items.Add("xxxx" + htmltext(gesant.Substring(sterm - 1, tterm - sterm)) + " | " + ctry(htmltext(abar(osi, 4))) + "  |  " + "<a href=http://www.medlist.example/mlpefetch.php?search=" + urlpart(abar(osi, 1)) + bl + ">" + htmltext(abar(osi, 1)) + "</a> " + " <a href=http://www.ncbi.nlm.nih.gov/pubmed/" + urlpart(abar(osi, 1)) + bl + "> via PubMed</a>")
                             If db = "PMC" And Not abar(osi, 1) = "" Then ListBox1.Items.Add("xxxx" + htmltext(gesant.Substring(sterm - 1, tterm - sterm)) + " | " + ctry(htmltext(abar(osi, 4))) + "  |  " + "<a href=http://www.ncbi.nlm.nih.gov/pubmed/" + urlpart(abar(osi, 1)) + bl + ">PMC via PubMed</a>+ " + "<a href=http://www.medlist.example/mlpefetch.php?search=" + urlpart(abar(osi, 1)) + bl + ">" + htmltext(abar(osi, 1)) + "</a>")
                             If db = "PMC" And abar(osi, 1) = "" Then ListBox1.Items.Add("xxxx" + htmltext(gesant.Substring(sterm - 1, tterm - sterm)) + " | " + ctry(htmltext(abar(osi, 4))) + "  |  " + "<a href=http://www.ncbi.nlm.nih.gov/pmc/" + urlpart(abar(osi, 19)) + bl + ">PMC via PMC</a>")
-
-                            gesant1 = gesant.Substring(sterm - 1, tterm - sterm)
 
                             sterm = tterm + 1
 
@@ -656,8 +647,6 @@ Public Class Form4
 
         indexerstx = abar(abarn, estn).Length
         abar(abarn, estn) = abar(abarn, estn).Substring(0, indexerstx - 1)
-        Dim abarsrz As String = abar(abarn, estn)
-        Dim abarem As String = ""
 
         If ests = "DP  - " Then
             If abar(abarn, estn).Length < 5 Then abar(abarn, estn) = abar(abarn, estn) + "                 "
@@ -668,7 +657,6 @@ Public Class Form4
             End If
             abar(abarn, estn) = abar(abarn, estn).Substring(0, 8)
             abar(abarn, estn) = 3200 - CInt(abar(abarn, estn).Substring(0, 4)) & abar(abarn, estn).Substring(0, 4) & " "
-            abarem = abar(abarn, estn)
 
             abar(abarn, estn) = Replace(abar(abarn, estn), "Jan", "z")
             abar(abarn, estn) = Replace(abar(abarn, estn), "Feb", "y")
@@ -746,7 +734,7 @@ Public Class Form4
 
             abaralle = ""
 
-            estz = estz.Substring(indexerst2 + 0)
+            estz = estz.Substring(indexerst2)
 
             abaralle = abaralle & "PMID- " & abar(abarn, 1) & nextstop1
             abaralle = abaralle & "PMC - " & abar(abarn, 19) & nextstop1
