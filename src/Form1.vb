@@ -286,10 +286,10 @@ Public Class Form1
                         ' viewer is started on the script just written.
                         timmer(1)
                         objshell = "C:\Program Files\Tracker Software\PDF Viewer\PDFXCview.exe /runjs """ & trackpdf & """ """ & foundFile & """"
-                        ' Shell returns without waiting for the viewer; style 2 starts it
+                        ' Shell returns without waiting for the viewer, which starts
                         ' minimized with focus. Files are handed over faster than they are saved,
                         ' hence the long pause after each pass.
-                        Shell(objshell, 2)
+                        Shell(objshell, AppWinStyle.MinimizedFocus)
                     End If
                 End If
             Next

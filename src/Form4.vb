@@ -50,7 +50,7 @@ Public Class Form4
                 Dim request As Uri = New Uri(weburl)
                 Dim R As System.Net.WebRequest
                 R = System.Net.WebRequest.Create(request)
-                R.Timeout = -1
+                R.Timeout = System.Threading.Timeout.Infinite
                 Using respon As System.Net.HttpWebResponse = R.GetResponse()
                     Dim stream As System.IO.Stream
                     stream = respon.GetResponseStream()
@@ -139,7 +139,7 @@ Public Class Form4
             If db = "PubMed" Then ni = MessageBox.Show("PubMed has " & maxminz & " Papers, this means " & 1 + Int(maxminz / 200) & " min of processing time.", "Collect PubMed Items", MessageBoxButtons.YesNo)
             If db = "PMC" Then ni = MessageBox.Show("PMC has " & maxminz & " Papers, this means " & 1 + Int(maxminz / 200) & " min of processing time.", "Collect P-M-C Items", MessageBoxButtons.YesNo)
 
-            If ni = 6 Then
+            If ni = DialogResult.Yes Then
 
 
                 If editmodus <> 6912 And maxminz > 20 Then
@@ -170,8 +170,8 @@ Public Class Form4
                 Loop
 
 
-                If db = "PubMed" Then esergebnis = esergebnis + "PMID- 00000000" + ChrW(10)
-                If db = "PMC" Then esergebnis = esergebnis + "PMC - 00000000" + ChrW(10)
+                If db = "PubMed" Then esergebnis = esergebnis + "PMID- 00000000" + vbLf
+                If db = "PMC" Then esergebnis = esergebnis + "PMC - 00000000" + vbLf
 
             End If
         End If
@@ -611,7 +611,7 @@ Public Class Form4
         Dim indexerst As Integer = esta.IndexOf(ests)
         Dim indexerstx As Integer = indexerst
         If indexerst > -1 Then
-            Dim nextstop As Integer = esta.IndexOf(ChrW(10), indexerst)
+            Dim nextstop As Integer = esta.IndexOf(ControlChars.Lf, indexerst)
 
             Dim tt As String = " "
             If ests = "AU  - " Then tt = ","
@@ -635,7 +635,7 @@ Public Class Form4
                     indexerst = esta.IndexOf("     ", indexerstx)
                 End If
                 If indexerst > 0 Then
-                    nextstop = esta.IndexOf(ChrW(10), indexerst)
+                    nextstop = esta.IndexOf(ControlChars.Lf, indexerst)
                 Else
                     nextstop = -1
                 End If
@@ -684,7 +684,7 @@ Public Class Form4
 
         Dim abaralle As String = ""
         Dim estab As String
-        Dim nextstop1 As String = ChrW(10)
+        Dim nextstop1 As String = vbLf
         Dim pubreportpcnt As Integer = 1
 
         estz = Replace(estz, vbCrLf, nextstop1, 1, -1, CompareMethod.Text)
