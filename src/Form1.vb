@@ -6,7 +6,7 @@ Imports System.Drawing.Printing
 Public Class Form1
     Public Event OutputDataReceived As DataReceivedEventHandler
     Public outLine As System.Diagnostics.DataReceivedEventArgs
-    Public txt3 As String
+    Public listfolder As String
     ''' <summary>
     ''' Print queue filled by printa and drawn by dtp_PrintPage. Rows 1 to 100000 and columns 1 to
     ''' 10 are used.
@@ -358,10 +358,10 @@ Public Class Form1
         ttx("Click a random file to select the appropriate Directory.")
         folderName = indirpathname("c:\", "All PDFs|*.pdf")
         If folderName = "" Then Exit Sub
-        txt3 = folderName
+        listfolder = folderName
 
-        ' Lists only the file names. The folder, with its trailing backslash, stays in txt3 so a
-        ' click in the list can rebuild the full path.
+        ' Lists only the file names. The folder, with its trailing backslash, stays in listfolder so
+        ' a click in the list can rebuild the full path.
         For Each foundFile In My.Computer.FileSystem.GetFiles(folderName)
             nofi = foundFile.LastIndexOf(IO.Path.DirectorySeparatorChar)
             folderName = foundFile.Substring(0, nofi + 1)
@@ -856,11 +856,11 @@ Public Class Form1
         Dim fonlen As Integer
 
         Dim folix As Integer
-        Dim lBrushWidth As Integer
+        Dim lineright As Integer
         Dim spchar0 As Integer
         Dim spchar1 As Integer
         Dim spchar2 As Integer
-        Dim spchar3 As Integer
+        Dim minlines As Integer
         Dim spchar0i As Integer
         Dim posix As Integer
 
@@ -901,7 +901,7 @@ Public Class Form1
 
             posix = CType(printarray.GetValue(prarlif, 8), Integer) + platliefl
             prarlifi = CType(printarray.GetValue(prarlif, 9), Integer) + platlo
-            spchar3 = CType(printarray.GetValue(prarlif, 10), Integer)
+            minlines = CType(printarray.GetValue(prarlif, 10), Integer)
 
             If prarli > platrere Then prarli = platliefl
             If posix > platrere Then posix = platrere
@@ -914,12 +914,12 @@ Public Class Form1
 
             While fostrx.Length > 1
 
-                lBrushWidth = prarli
+                lineright = prarli
                 ' Extends the candidate line to the next space or hyphen until its measured width
                 ' reaches the right x. 1000000 makes a missing space or hyphen lose the
                 ' comparison. The piece drawn ends at the last break that still fit, including the
                 ' space or hyphen itself.
-                While lBrushWidth < posix And spchar2 < fostrx.Length - 1
+                While lineright < posix And spchar2 < fostrx.Length - 1
                     spchar0 = spchar2
                     spchar1 = fostrx.IndexOf(" ", spchar0 + 1)
                     If spchar1 = -1 Then spchar1 = 1000000
@@ -936,7 +936,7 @@ Public Class Form1
 
                     Dim sizeF As SizeF = e.Graphics.MeasureString(fostr2, foto0)
 
-                    lBrushWidth = CInt(sizeF.Width + prarli)
+                    lineright = CInt(sizeF.Width + prarli)
                 End While
 
                 If spchar2 >= fostrx.Length - 1 Then spchar0 = spchar2
@@ -971,8 +971,8 @@ Public Class Form1
 
             ' Pads with blank lines up to the row's minimum line count. A row with minimum 3 that
             ' wrapped into 1 line moves down a further 2 × 1.5 × size.
-            If folix < spchar3 Then
-                preliz = CInt(preliz + fonlen * 1.5 * (spchar3 - folix))
+            If folix < minlines Then
+                preliz = CInt(preliz + fonlen * 1.5 * (minlines - folix))
 
                 printcursory0 = preliz
                 printcursorx0 = prarli
@@ -1044,14 +1044,14 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' In "printout" mode a click prints the selected file from the folder in txt3. In
+    ''' In "printout" mode a click prints the selected file from the folder in listfolder. In
     ''' "printoption" mode, set by Button6, a click takes the first two characters of the entry as
     ''' the print mode and switches back.
     ''' </summary>
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         If lb1mode = "printout" Then
             Dim foundFile As String
-            foundFile = txt3 & ListBox1.Text
+            foundFile = listfolder & ListBox1.Text
             pdfprint(foundFile, docprintmode)
         End If
 

@@ -150,22 +150,22 @@ Public Class Form4
                 If db = "PubMed" Then esearch = esearchstr("http://eutils.ncbi.nlm.nih.gov/entrez/eutils/esearch.fcgi?db=pubmed&tool=YOUR_TOOL_NAME&email=user@mail.example&term=" & sterm & "&retmode=xml&rettype=uilist&sort=journal&retstart=0&retmax=" & maxminz)
                 If db = "PMC" Then esearch = esearchstr("http://eutils.ncbi.nlm.nih.gov/entrez/eutils/esearch.fcgi?db=pmc&tool=YOUR_TOOL_NAME&email=user@mail.example&term=" & sterm & "&retmode=xml&rettype=uilist&sort=journal&retstart=0&retmax=" & maxminz)
                 esearch = esearch & ","
-                Dim i01 As Integer = 0
-                Dim i02 As Integer = 0
-                Dim i03 As Integer = 0
-                Dim i022 As String = ""
+                Dim idpos As Integer = 0
+                Dim idsinbatch As Integer = 0
+                Dim idslen As Integer = 0
+                Dim idbatch As String = ""
 
-                i03 = esearch.Length
+                idslen = esearch.Length
                 esergebnis = ""
-                Do While i01 < i03
-                    Dim i023 As String = esearch.Substring(i01, 1)
-                    i022 = i022 & i023
-                    i01 = i01 + 1
-                    If i023 = zusatztrennzeichen Then i02 = i02 + 1
-                    If i02 = 100 Or i01 = i03 Then
-                        esergebnis = esergebnis + efetchstr(i022, "0", "100", db)
-                        i022 = ""
-                        i02 = 0
+                Do While idpos < idslen
+                    Dim idchar As String = esearch.Substring(idpos, 1)
+                    idbatch = idbatch & idchar
+                    idpos = idpos + 1
+                    If idchar = zusatztrennzeichen Then idsinbatch = idsinbatch + 1
+                    If idsinbatch = 100 Or idpos = idslen Then
+                        esergebnis = esergebnis + efetchstr(idbatch, "0", "100", db)
+                        idbatch = ""
+                        idsinbatch = 0
                     End If
                 Loop
 
@@ -685,7 +685,7 @@ Public Class Form4
         Dim abaralle As String = ""
         Dim estab As String
         Dim nextstop1 As String = vbLf
-        Dim pubreportpcnt As Integer = 1
+        Dim again As Integer = 1
 
         estz = Replace(estz, vbCrLf, nextstop1, 1, -1, CompareMethod.Text)
 
@@ -703,9 +703,9 @@ Public Class Form4
             End If
             If indexerst2 < 0 Then Exit Do
             estab = estz.Substring(indexerst1, indexerst2 - indexerst1)
-            pubreportpcnt = 1
-            Do While pubreportpcnt = 1
-                pubreportpcnt = 0
+            again = 1
+            Do While again = 1
+                again = 0
 
                 abarset(estab, "PMID- ", 1, abarn)
                 abarset(estab, "PMC - ", 19, abarn)
