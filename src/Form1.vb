@@ -323,10 +323,8 @@ Public Class Form1
     ''' 12 seconds, and the run stops for confirmation after each 100 files.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim txt2 As String
         Dim bb As Integer
 
-        txt2 = ""
         bb = 0
         Dim dp1 As String
         dp1 = indirpathname("c:\", "All PDFs|*.pdf")
@@ -342,7 +340,7 @@ Public Class Form1
 
             If bb = 100 Then
                 bb = 0
-                txt2 = InputBox("To print the next 100 PDF's, press Enter/OK")
+                InputBox("To print the next 100 PDF's, press Enter/OK")
             End If
         Next
         TextBox1.Text = "*talvorio fertig"
@@ -700,7 +698,6 @@ Public Class Form1
     ''' empty string.
     ''' </summary>
     Function infilestr(path As String, ipb As Integer)
-        Dim indat As String
         Dim nofi As Integer
         Dim rn1 As String
         Dim rn2 As String
@@ -714,7 +711,7 @@ Public Class Form1
         OpenFileDialog1.InitialDirectory = rn1
         OpenFileDialog1.Filter = ifil2
         If ipb = 0 Then
-            indat = OpenFileDialog1.ShowDialog.ToString
+            OpenFileDialog1.ShowDialog()
         End If
         If ipb = 1 Then
             OpenFileDialog1.FileName = rn1 + rn2

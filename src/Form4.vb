@@ -109,7 +109,7 @@ Public Class Form4
             rim = 0
         End If
         If rim > 0 Then
-            Return "" & ri.Substring(1, rim)
+            Return ri.Substring(1, rim)
         End If
 
         Return ""
